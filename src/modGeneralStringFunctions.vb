@@ -49,16 +49,16 @@ Module modGeneralStringFunctions
     End Function
 
     Public Function TrailingSlash(ByVal MyString As String) As String
-        'This function ensures that 'MyString' has a backslash
-        'appended to the end of it. This is useful when manipulating
-        'file names.
-        '<-----Example---->
+        'This function ensures that 'MyString' has the platform's directory
+        'separator ("\" on Windows, "/" elsewhere) appended to the end of it.
+        'This is useful when manipulating file names.
+        '<-----Example (on Windows)---->
         '               Dim FileName As string
         '               FileName = TrailingSlash("C:\MyDocs")
         '               'FileName will contain "C:\MyDocs\"
         '               FileName = FileName & "Project.vsd"
-        If Right(MyString, 1) <> "\" And Right(MyString, 1) <> "/" Then MyString = MyString & "\"
-        'If last char is not a slash then add one
+        If Right(MyString, 1) <> "\" And Right(MyString, 1) <> "/" Then MyString = MyString & IO.Path.DirectorySeparatorChar
+        'If last char is not a slash then add the separator
         TrailingSlash = MyString
         'Return the string
     End Function
@@ -196,7 +196,7 @@ Module modGeneralStringFunctions
             i -= 1
         Loop
         ' The slash is left off, so "C:\dvd\a.vob" gives "C:\dvd" and a bare file name gives "".
-        GetPathFromPathFile = Path.Substring(0, i)
+        GetPathFromPathFile = Path.Substring(0, Math.Max(i - 1, 0))
     End Function
 
     Public Function GetVolumeFromPathFile(ByVal Path As String) As String
