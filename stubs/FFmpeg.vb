@@ -58,7 +58,7 @@ Public Class AvFormatContext
         Do
             line = Packets.StandardOutput.ReadLine()
             If line Is Nothing Then Return Nothing
-            line = line.Trim(","c, " "c, ControlChars.Cr)
+            line = line.Trim()
         Loop While line = ""
         Return New AvPacket(CInt(line))
     End Function

@@ -98,21 +98,28 @@ Public Class FrameExtractorTests
         Assert.Equal(dest, Settings.DestPath)
     End Sub
 
-    <Fact>
-    Public Sub Go_SavesEveryNthFrameInsideTheFolder()
+    ' Presses GO! on a frmMain set to the slider position and the clip, with during queued for the
+    ' run's DoEvents; GO! must be back afterwards. Returns the destination folder.
+    Private Function RunGo(ByVal mode As Integer, ByVal during As Action(Of frmMain)) As String
         Dim dest As String = Directory.CreateDirectory(Path.Combine(Work, "out")).FullName
         Using frm As New frmMain()
             frm.Show()
-            frm.tbMode.Value = 4
+            frm.tbMode.Value = mode
             frm.labSource.Text = MakeClip()
             frm.labDest.Text = dest
-            Dim typed As New KeyPressEventArgs("x"c)
-            frm.BeginInvoke(New MethodInvoker(Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.txtBaseName, {typed})))
+            frm.BeginInvoke(New MethodInvoker(Sub() during(frm)))
             frm.cmdGo_Click(frm.cmdGo, EventArgs.Empty)
-            Assert.True(typed.Handled)
             Assert.True(frm.cmdGo.Visible)
             Assert.False(frm.cmdAbort.Visible)
         End Using
+        Return dest
+    End Function
+
+    <Fact>
+    Public Sub Go_SavesEveryNthFrameInsideTheFolder()
+        Dim typed As New KeyPressEventArgs("x"c)
+        Dim dest As String = RunGo(4, Sub(frm) GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.txtBaseName, {typed}))
+        Assert.True(typed.Handled)
         ' Skip 4, offset 2: frames 2, 6, 10, 14, 18 and 22 of the 25.
         Dim files As String() = Directory.GetFiles(Work, "*", SearchOption.AllDirectories).Where(Function(f) f.EndsWith(".bmp")).OrderBy(Function(f) f).ToArray()
         Assert.Equal(Enumerable.Range(0, 6).Select(Function(j) Path.Combine(dest, "Frame" & j.ToString("000000") & ".bmp")), files)
@@ -126,16 +133,7 @@ Public Class FrameExtractorTests
 
     <Fact>
     Public Sub Abort_EndsTheRunEarly()
-        Dim dest As String = Directory.CreateDirectory(Path.Combine(Work, "out")).FullName
-        Using frm As New frmMain()
-            frm.Show()
-            frm.tbMode.Value = 1
-            frm.labSource.Text = MakeClip()
-            frm.labDest.Text = dest
-            frm.BeginInvoke(New MethodInvoker(Sub() frm.cmdAbort.PerformClick()))
-            frm.cmdGo_Click(frm.cmdGo, EventArgs.Empty)
-            Assert.True(frm.cmdGo.Visible)
-        End Using
+        Dim dest As String = RunGo(1, Sub(frm) frm.cmdAbort.PerformClick())
         Assert.InRange(Directory.GetFiles(dest).Length, 0, 24)
     End Sub
 End Class
