@@ -85,43 +85,42 @@ End Class
 
 Public Class AvCodecContext
     Public ReadOnly Type As CodecType
-    Private ReadOnly Path As String
-    Private ReadOnly Index, Width, Height As Integer
+    Friend ReadOnly Path As String
+    Friend ReadOnly Index, Width, Height As Integer
 
     Friend Sub New(ByVal path As String, ByVal index As Integer, ByVal type As CodecType, ByVal width As Integer, ByVal height As Integer)
         Me.Path = path : Me.Index = index : Me.Type = type : Me.Width = width : Me.Height = height
     End Sub
 
     Public Function GetDecoder() As AvCodec
-        Return New AvCodec(Path, Index, Width, Height)
+        Return New AvCodec(Me)
     End Function
 End Class
 
 Public Class AvCodec
     Implements IDisposable
-    Private ReadOnly Path As String
-    Private ReadOnly Index, Width, Height As Integer
+    Private ReadOnly Context As AvCodecContext
     Private Decoder As Process
 
-    Friend Sub New(ByVal path As String, ByVal index As Integer, ByVal width As Integer, ByVal height As Integer)
-        Me.Path = path : Me.Index = index : Me.Width = width : Me.Height = height
+    Friend Sub New(ByVal context As AvCodecContext)
+        Me.Context = context
     End Sub
 
     ''' <summary>Starts ffmpeg decoding this one stream, a frame for each decoded picture.</summary>
     Public Sub Open()
-        Decoder = Start("ffmpeg", "-v error -i """ & Path & """ -map 0:" & Index & " -fps_mode passthrough -f rawvideo -pix_fmt bgr24 -")
+        Decoder = Start("ffmpeg", "-v error -i """ & Context.Path & """ -map 0:" & Context.Index & " -fps_mode passthrough -f rawvideo -pix_fmt bgr24 -")
     End Sub
 
     ''' <summary>The next decoded frame, or Nothing when there is none.</summary>
     Public Function DecodeVideo(ByVal packet As AvPacket) As AvFrame
-        Dim data(Width * Height * 3 - 1) As Byte
+        Dim data(Context.Width * Context.Height * 3 - 1) As Byte
         Dim got As Integer = 0
         Do While got < data.Length
             Dim n As Integer = Decoder.StandardOutput.BaseStream.Read(data, got, data.Length - got)
             If n = 0 Then Return Nothing
             got += n
         Loop
-        Return New AvFrame(Width, Height, data)
+        Return New AvFrame(Context.Width, Context.Height, data)
     End Function
 
     Public Sub Close()
