@@ -206,8 +206,8 @@ Module modGeneralStringFunctions
         For i = 1 To Len(Path)
             If Mid(Path, i, 1) = "\" Or Mid(Path, i, 1) = "/" Then Exit For
         Next
-        ' The first slash is kept, so "C:\dvd\a.vob" gives "C:\".
-        GetVolumeFromPathFile = Path.Substring(0, i)
+        ' The first slash is kept, so "C:\dvd\a.vob" gives "C:\" and a bare file name gives "".
+        GetVolumeFromPathFile = Path.Substring(0, If(i > Len(Path), 0, i))
     End Function
 
     Public Function ConvertByteArrayToString(ByVal ByteArray() As Byte) As String
@@ -245,10 +245,10 @@ Module modGeneralStringFunctions
         Dim str As String
         Dim i As Long
         str = ""
-        ' Index must be below the array's last index. An Index equal to UBound or beyond gives an
-        ' empty string, not an error.
-        If UBound(ByteArray) > Index Then
-            If UBound(ByteArray) < Index + Length Then Length = UBound(ByteArray) - Index
+        ' Index must be within the array. An Index beyond UBound gives an empty string, not an
+        ' error, and a block running past the end stops at the last byte.
+        If UBound(ByteArray) >= Index Then
+            If UBound(ByteArray) < Index + Length - 1 Then Length = UBound(ByteArray) - Index + 1
             ' Without clamping, Index 4 and Length 3 read bytes 4, 5 and 6, and a Length of zero
             ' reads nothing.
             For i = Index To Index + Length - 1

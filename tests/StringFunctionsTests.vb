@@ -6,6 +6,7 @@ Public Class StringFunctionsTests
         Assert.Equal("C:\dvd", GetPathFromPathFile("C:\dvd\a.vob"))
         Assert.Equal("", GetPathFromPathFile("a.vob"))
         Assert.Equal("C:\", GetVolumeFromPathFile("C:\dvd\a.vob"))
+        Assert.Equal("", GetVolumeFromPathFile("a.vob"))
         Assert.Equal("clip", StripExtension("clip.vob"))
         Assert.Equal("C:\dvd", StripExtension("C:\dvd.x\clip"))
         Assert.Equal("", StripExtension(".vob"))
@@ -36,8 +37,10 @@ Public Class StringFunctionsTests
         Assert.Equal("A B ", ConvertByteArrayToString({65, 0, 66, 200}))
         Assert.Equal("A B", ConvertByteArrayNullTermToString({65, 9, 66, 0, 67}))
         Assert.Equal("EFG", ConvertByteArrayBlockToString(bytes, 4, 3))
-        Assert.Equal("HI", ConvertByteArrayBlockToString(bytes, 7, 5))
-        Assert.Equal("", ConvertByteArrayBlockToString(bytes, 9, 1))
+        Assert.Equal("EFGHIJ", ConvertByteArrayBlockToString(bytes, 4, 6))
+        Assert.Equal("HIJ", ConvertByteArrayBlockToString(bytes, 7, 5))
+        Assert.Equal("J", ConvertByteArrayBlockToString(bytes, 9, 1))
+        Assert.Equal("", ConvertByteArrayBlockToString(bytes, 10, 1))
         Assert.Equal("", ConvertByteArrayBlockToString(bytes, 4, 0))
     End Sub
 
