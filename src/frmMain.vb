@@ -18,7 +18,7 @@ Public Class frmMain
         AbortFlag = False
         Lock = True
         Dim Codec As AvCodec
-        Dim VidFile As AvFormatContext = AvFormatContext.Open(labSource.Text)
+        Dim VidFile As AvFormatContext = Nothing
         Dim CountFrame As Integer
         Dim CountOut As Integer
         Dim VidFrame As AvPacket
@@ -29,59 +29,76 @@ Public Class frmMain
         Dim NewBit As Bitmap
         Dim ID As Integer
 
-        For Each VidStream In VidFile.GetStreams()
-            If VidStream.CodecContext.Type = CodecType.CODEC_TYPE_VIDEO Then
-                VidCodec = VidStream
-                Exit For
-            End If
-        Next
-        ' The source must contain a video stream. Otherwise VidCodec is still Nothing here.
-        Codec = VidCodec.CodecContext.GetDecoder
-        Codec.Open()
-        VidFrame = Nothing
-        VidFrame = VidFile.ReadFrame(Nothing)
-        CountFrame = 0
-        CountOut = 0
-        Do Until VidFrame Is Nothing
-            If VidFrame.StreamIndex = VidCodec.Index Then
-                DecVidFrame = Nothing
-                DecVidFrame = Codec.DecodeVideo(VidFrame)
-                If Not DecVidFrame Is Nothing Then
-                    ' A frame is saved when (CountFrame + FrameOffset) is a multiple of FrameSkip.
-                    ' For example, with FrameSkip 4 and FrameOffset 2, frames 2, 6, 10 and so on
-                    ' are saved, so sampling starts half an interval in.
-                    If (CountFrame + FrameOffset) Mod FrameSkip = 0 Then
-                        NewBit = DecVidFrame.ConvertToBitmap
-                        labProg.Text = "Saving Frame" & vbCrLf & CountOut.ToString & "/" & CountFrame.ToString
-                        ' CountOut numbers the output files consecutively from 0, independent of
-                        ' how many frames were skipped. The base name and folder are read again
-                        ' for every frame.
-                        NewBit.Save(TrailingSlash(labDest.Text) & txtBaseName.Text & NumToStringWLZ(CountOut, 6) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
-                        NewBit.Dispose()
-                        NewBit = Nothing
-                        CountOut += 1
-                    End If
-                    ' CountFrame counts only decoded video frames. Packets of other streams, or
-                    ' packets that yield no frame, do not move the sampling pattern.
-                    CountFrame += 1
+        Try
+            VidFile = AvFormatContext.Open(labSource.Text)
+            For Each VidStream In VidFile.GetStreams()
+                If VidStream.CodecContext.Type = CodecType.CODEC_TYPE_VIDEO Then
+                    VidCodec = VidStream
+                    Exit For
                 End If
-                If Not DecVidFrame Is Nothing Then
-                    DecVidFrame.Dispose()
-                    DecVidFrame = Nothing
-                End If
-            End If
+            Next
+            ' The source must contain a video stream. Otherwise VidCodec is still Nothing here.
+            If VidCodec Is Nothing Then Throw New System.IO.InvalidDataException("The source has no video stream.")
+            Codec = VidCodec.CodecContext.GetDecoder
+            Codec.Open()
+            VidFrame = Nothing
             VidFrame = VidFile.ReadFrame(Nothing)
-            ' The loop runs on the UI thread, so DoEvents is what lets cmdAbort_Click set
-            ' AbortFlag during a run. AbortFlag is only checked once per packet.
-            Application.DoEvents()
-            If AbortFlag Then
-                Exit Do
-            End If
-        Loop
+            CountFrame = 0
+            CountOut = 0
+            Do Until VidFrame Is Nothing
+                If VidFrame.StreamIndex = VidCodec.Index Then
+                    DecVidFrame = Nothing
+                    DecVidFrame = Codec.DecodeVideo(VidFrame)
+                    If Not DecVidFrame Is Nothing Then
+                        ' A frame is saved when (CountFrame + FrameOffset) is a multiple of FrameSkip.
+                        ' For example, with FrameSkip 4 and FrameOffset 2, frames 2, 6, 10 and so on
+                        ' are saved, so sampling starts half an interval in.
+                        If (CountFrame + FrameOffset) Mod FrameSkip = 0 Then
+                            NewBit = DecVidFrame.ConvertToBitmap
+                            labProg.Text = "Saving Frame" & vbCrLf & CountOut.ToString & "/" & CountFrame.ToString
+                            ' CountOut numbers the output files consecutively from 0, independent of
+                            ' how many frames were skipped. The base name and folder are read again
+                            ' for every frame.
+                            NewBit.Save(TrailingSlash(labDest.Text) & txtBaseName.Text & NumToStringWLZ(CountOut, 6) & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+                            NewBit.Dispose()
+                            NewBit = Nothing
+                            CountOut += 1
+                        End If
+                        ' CountFrame counts only decoded video frames. Packets of other streams, or
+                        ' packets that yield no frame, do not move the sampling pattern.
+                        CountFrame += 1
+                    End If
+                    If Not DecVidFrame Is Nothing Then
+                        DecVidFrame.Dispose()
+                        DecVidFrame = Nothing
+                    End If
+                End If
+                VidFrame.Dispose()
+                VidFrame = VidFile.ReadFrame(Nothing)
+                ' The loop runs on the UI thread, so DoEvents is what lets cmdAbort_Click set
+                ' AbortFlag during a run. AbortFlag is only checked once per packet.
+                Application.DoEvents()
+                If AbortFlag Then
+                    Exit Do
+                End If
+            Loop
+        Catch ex As Exception
+            ' A failed run (no video stream, a frame that can't be saved) is reported, and the
+            ' clean-up below still runs.
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        End Try
         ' After a normal end VidFrame is Nothing, and the Catch absorbs the failed Dispose. After
-        ' an abort it holds the packet read last.
+        ' an abort or a failure it holds the packet read last.
         Try
             VidFrame.Dispose()
+        Catch
+        End Try
+        Try
+            NewBit.Dispose()
+        Catch
+        End Try
+        Try
+            DecVidFrame.Dispose()
         Catch
         End Try
         Try

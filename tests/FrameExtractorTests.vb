@@ -98,19 +98,22 @@ Public Class FrameExtractorTests
         Assert.Equal(dest, Settings.DestPath)
     End Sub
 
-    ' Presses GO! on a frmMain set to the slider position and the clip, with during queued for the
-    ' run's DoEvents; GO! must be back afterwards. Returns the destination folder.
-    Private Function RunGo(ByVal mode As Integer, ByVal during As Action(Of frmMain)) As String
+    ' Presses GO! on a frmMain set to the slider position, the source (the clip by default) and
+    ' the base name, with during queued for the run's DoEvents; GO! and typing must be back
+    ' afterwards. Returns the destination folder.
+    Private Function RunGo(ByVal mode As Integer, ByVal during As Action(Of frmMain), Optional ByVal source As String = Nothing, Optional ByVal baseName As String = "Frame") As String
         Dim dest As String = Directory.CreateDirectory(Path.Combine(Work, "out")).FullName
         Using frm As New frmMain()
             frm.Show()
             frm.tbMode.Value = mode
-            frm.labSource.Text = MakeClip()
+            frm.labSource.Text = If(source, MakeClip())
             frm.labDest.Text = dest
+            frm.txtBaseName.Text = baseName
             frm.BeginInvoke(New MethodInvoker(Sub() during(frm)))
             frm.cmdGo_Click(frm.cmdGo, EventArgs.Empty)
             Assert.True(frm.cmdGo.Visible)
             Assert.False(frm.cmdAbort.Visible)
+            Assert.False(frm.Lock)
         End Using
         Return dest
     End Function
@@ -135,5 +138,18 @@ Public Class FrameExtractorTests
     Public Sub Abort_EndsTheRunEarly()
         Dim dest As String = RunGo(1, Sub(frm) frm.cmdAbort.PerformClick())
         Assert.InRange(Directory.GetFiles(dest).Length, 0, 24)
+    End Sub
+
+    ' A failed run is reported in a message box, and GO! comes back: a source with no video
+    ' stream, and a base name that names a folder that isn't there.
+    <Fact>
+    Public Sub Go_ReportsAFailedRun()
+        Dim audio As String = Path.Combine(Work, "audio.vob")
+        Using p As Process = Process.Start("ffmpeg", "-v error -y -f lavfi -i sine=sample_rate=48000 -t 1 -c:a ac3 -f vob """ & audio & """")
+            p.WaitForExit()
+        End Using
+        RunGo(1, Sub(frm) AnswerDialog(frm, "OK"), audio)
+        RunGo(1, Sub(frm) AnswerDialog(frm, "OK"), Nothing, "x/")
+        Assert.Empty(Directory.GetFiles(Work, "*.bmp", SearchOption.AllDirectories))
     End Sub
 End Class
