@@ -149,7 +149,7 @@ Public Class FrameExtractorTests
             p.WaitForExit()
         End Using
         RunGo(1, Sub(frm) AnswerDialog(frm, "OK"), audio)
-        RunGo(1, Sub(frm) AnswerDialog(frm, "OK"), Nothing, "x/")
+        RunGo(1, Sub(frm) AnswerDialog(frm, "OK"), baseName:="x/")
         Assert.Empty(Directory.GetFiles(Work, "*.bmp", SearchOption.AllDirectories))
     End Sub
 End Class
