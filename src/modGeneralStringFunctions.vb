@@ -21,11 +21,11 @@ Module modGeneralStringFunctions
         If InStr(1, fileName, ".") <> 0 Then
             i = Len(fileName)
             Do Until i < 1
-                If Mid(fileName, CType(i, Int32), 1) = "." Then Exit Do
+                If Mid(fileName, i, 1) = "." Then Exit Do
                 i = i - 1
             Loop
             ' The last dot anywhere counts, even one in a folder name, and ".vob" gives "".
-            StripExtension = Left(fileName, CType(i - 1, Int32))
+            StripExtension = Left(fileName, i - 1)
         Else
             StripExtension = fileName
         End If
@@ -37,7 +37,7 @@ Module modGeneralStringFunctions
         If InStr(1, fileName, ".") <> 0 Then
             i = Len(fileName)
             Do Until i < 1
-                If Mid(fileName, CType(i, Int32), 1) = "." Then Exit Do
+                If Mid(fileName, i, 1) = "." Then Exit Do
                 i = i - 1
             Loop
             ' The dot itself is left off, so "clip.vob" gives "vob". With no dot the whole name
@@ -95,10 +95,10 @@ Module modGeneralStringFunctions
 
         i = Len(MyString)
         Do Until i < 1
-            If Mid(MyString, CType(i, Int32), CType(1, Int32)) <> " " Then Exit Do
+            If Mid(MyString, i, 1) <> " " Then Exit Do
             i = i - 1
         Loop
-        TrimSpaces = Left(MyString, CType(i, Int32))
+        TrimSpaces = Left(MyString, i)
     End Function
 
     Public Function RemoveBracketedText(ByVal str As String) As String
@@ -121,11 +121,11 @@ Module modGeneralStringFunctions
             If i = 0 Then Exit Do
             j = InStr(CType(i, Int32), tstr, ")")
             If j = 0 Then
-                tstr = Left(tstr, CType(i - 1, Int32))
+                tstr = Left(tstr, i - 1)
             Else
                 ' For "Title (1961) x", i is 7 and j is 12, which leaves "Title  x". The double
                 ' space is collapsed below.
-                tstr = Left(tstr, CType(i - 1, Int32)) & Right(tstr, CType(Len(tstr) - j, Int32))
+                tstr = Left(tstr, i - 1) & Right(tstr, Len(tstr) - j)
             End If
         Loop
 
@@ -149,7 +149,7 @@ Module modGeneralStringFunctions
             If i = 0 Then Exit Do
             ' Each pass drops one space from the first pair, so "a    b" takes three passes to
             ' become "a b".
-            tstr = Left(tstr, CType(i - 1, Int32)) & Right(tstr, CType(Len(tstr) - i, Int32))
+            tstr = Left(tstr, i - 1) & Right(tstr, Len(tstr) - i)
             pstr = tstr
         Loop
 
@@ -217,8 +217,8 @@ Module modGeneralStringFunctions
         For i = LBound(ByteArray) To UBound(ByteArray)
             ' Unprintable bytes become spaces rather than being dropped. That keeps one character
             ' per byte, so offsets into the array match offsets into the text.
-            If ByteArray(CType(i, Int32)) > 31 And ByteArray(CType(i, Int32)) < 128 Then
-                str = str & Chr(ByteArray(CType(i, Int32)))
+            If ByteArray(i) > 31 And ByteArray(i) < 128 Then
+                str = str & Chr(ByteArray(i))
             Else
                 str = str & " "
             End If
@@ -231,11 +231,11 @@ Module modGeneralStringFunctions
         Dim i As Long
         str = ""
         For i = LBound(ByteArray) To UBound(ByteArray)
-            If ByteArray(CType(i, Int32)) > 31 And ByteArray(CType(i, Int32)) < 128 Then
-                str = str & Chr(ByteArray(CType(i, Int32)))
+            If ByteArray(i) > 31 And ByteArray(i) < 128 Then
+                str = str & Chr(ByteArray(i))
             Else
                 ' The first zero byte ends the text. Other control bytes still become spaces.
-                If ByteArray(CType(i, Int32)) = 0 Then Exit For Else str = str & " "
+                If ByteArray(i) = 0 Then Exit For Else str = str & " "
             End If
         Next i
         ConvertByteArrayNullTermToString = str
@@ -252,8 +252,8 @@ Module modGeneralStringFunctions
             ' Without clamping, Index 4 and Length 3 read bytes 4, 5 and 6, and a Length of zero
             ' reads nothing.
             For i = Index To Index + Length - 1
-                If ByteArray(CType(i, Int32)) > 31 And ByteArray(CType(i, Int32)) < 128 Then
-                    str = str & Chr(ByteArray(CType(i, Int32)))
+                If ByteArray(i) > 31 And ByteArray(i) < 128 Then
+                    str = str & Chr(ByteArray(i))
                 Else
                     str = str & " "
                 End If
