@@ -27,7 +27,6 @@ Public Class frmMain
         VidStream = Nothing
         Dim DecVidFrame As AvFrame
         Dim NewBit As Bitmap
-        Dim ID As Integer
 
         Try
             VidFile = AvFormatContext.Open(labSource.Text)
@@ -241,7 +240,6 @@ Public Class frmMain
     ''' exists. The check runs when a path is picked, not when a run starts.
     ''' </summary>
     Private Function CheckFilesAndPaths() As Boolean
-        Dim FileOK As Boolean = True
         If labSource.Text = "" Or labDest.Text = "" Then
             Return False
         End If

@@ -7,9 +7,7 @@ Module modGeneralStringFunctions
 
         ' For val 7 and leadingZ 3 the result is "007". A longer number is returned unchanged.
         If Len(tstr) < leadingZ Then
-            Dim tempstr As String
-            tempstr = StrDup(leadingZ - Len(tstr), "0")
-            NumToStringWLZ = tempstr & tstr
+            NumToStringWLZ = StrDup(leadingZ - Len(tstr), "0") & tstr
         Else
             NumToStringWLZ = tstr
         End If
@@ -137,11 +135,9 @@ Module modGeneralStringFunctions
 
     Public Function RemoveDuplicateSpaces(ByVal str As String) As String
         Dim tstr As String
-        Dim pstr As String
         Dim i As Long
 
         tstr = str
-        pstr = tstr
 
         i = 1
         Do Until i = 0
@@ -150,10 +146,9 @@ Module modGeneralStringFunctions
             ' Each pass drops one space from the first pair, so "a    b" takes three passes to
             ' become "a b".
             tstr = Left(tstr, i - 1) & Right(tstr, Len(tstr) - i)
-            pstr = tstr
         Loop
 
-        Return pstr
+        Return tstr
     End Function
 
     Public Function RemoveTrailingSpace(ByVal str As String) As String
@@ -436,14 +431,12 @@ Module modGeneralStringFunctions
 
     Public Function StripToXML(ByVal str As String) As String
         Dim i As Integer
-        Dim tstr As String
 
-        tstr = str
         StripToXML = ""
-        For i = 0 To Len(tstr) - 1
+        For i = 0 To Len(str) - 1
             ' Asc reads only the first character of the substring, which is the character at i.
             ' Tab is kept; CR, LF and other control characters are dropped.
-            If Asc(tstr.Substring(i)) > 31 Or Asc(tstr.Substring(i)) = 9 Then StripToXML &= tstr.Substring(i, 1)
+            If Asc(str.Substring(i)) > 31 Or Asc(str.Substring(i)) = 9 Then StripToXML &= str.Substring(i, 1)
         Next i
     End Function
 
