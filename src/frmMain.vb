@@ -23,7 +23,7 @@ Public Class frmMain
         Dim CountOut As Integer
         Dim VidFrame As AvPacket
         Dim VidStream As AvStream
-        Dim VidCodec As AvStream = Nothing
+        Dim VideoStream As AvStream = Nothing
         VidStream = Nothing
         Dim DecVidFrame As AvFrame
         Dim NewBit As Bitmap
@@ -32,20 +32,20 @@ Public Class frmMain
             VidFile = AvFormatContext.Open(labSource.Text)
             For Each VidStream In VidFile.GetStreams()
                 If VidStream.CodecContext.Type = CodecType.CODEC_TYPE_VIDEO Then
-                    VidCodec = VidStream
+                    VideoStream = VidStream
                     Exit For
                 End If
             Next
-            ' The source must contain a video stream. Otherwise VidCodec is still Nothing here.
-            If VidCodec Is Nothing Then Throw New System.IO.InvalidDataException("The source has no video stream.")
-            Codec = VidCodec.CodecContext.GetDecoder
+            ' The source must contain a video stream. Otherwise VideoStream is still Nothing here.
+            If VideoStream Is Nothing Then Throw New System.IO.InvalidDataException("The source has no video stream.")
+            Codec = VideoStream.CodecContext.GetDecoder
             Codec.Open()
             VidFrame = Nothing
             VidFrame = VidFile.ReadFrame(Nothing)
             CountFrame = 0
             CountOut = 0
             Do Until VidFrame Is Nothing
-                If VidFrame.StreamIndex = VidCodec.Index Then
+                If VidFrame.StreamIndex = VideoStream.Index Then
                     DecVidFrame = Nothing
                     DecVidFrame = Codec.DecodeVideo(VidFrame)
                     If Not DecVidFrame Is Nothing Then
@@ -109,7 +109,7 @@ Public Class frmMain
         Catch
         End Try
         Try
-            VidCodec.Dispose()
+            VideoStream.Dispose()
         Catch
         End Try
         Try
@@ -151,9 +151,9 @@ Public Class frmMain
         If ofdSource.ShowDialog = Windows.Forms.DialogResult.Cancel Then
             Exit Sub
         End If
-        Dim fileManager As New System.IO.FileInfo(ofdSource.FileName)
-        My.Settings.SourcePath = fileManager.DirectoryName
-        My.Settings.SourceFile = fileManager.Name
+        Dim SFile As New System.IO.FileInfo(ofdSource.FileName)
+        My.Settings.SourcePath = SFile.DirectoryName
+        My.Settings.SourceFile = SFile.Name
         My.Settings.Save()
         labSource.Text = ofdSource.FileName
         cmdGo.Enabled = CheckFilesAndPaths()
